@@ -121,6 +121,7 @@ Public Class InternetProcessStartUrlCommnad
                     '2.- Aquí ya, sí que podemos hacer la conversión, con una LOGICA
                     unTextWriter.WriteLine("Proceso [Start] - Conversion a cadena - Iniciando")
                     unaUrl = TryCast(parameter, String)
+                    Me.SetDireccionUrlQueSeMuestra = unaUrl
                     unTextWriter.WriteLine("Proceso [Start] - Conversion a cadena - Finalizado OK")
 
                     '3.- Inicio del proceso
@@ -194,7 +195,7 @@ Public Class InternetProcessStartUrlCommnad
     ''' The IsDisposed check stops the cleanup from running twice; the URL is cleared first, and
     ''' then the base class clears the delegates and sets the disposed flag.
     ''' </summary>
-    Protected Overloads Sub Dispose(ByVal paramQuienMeLLama As Boolean)
+    Protected Overrides Sub Dispose(ByVal paramQuienMeLLama As Boolean)
         If Not Me.IsDisposed Then
             If paramQuienMeLLama Then
 
