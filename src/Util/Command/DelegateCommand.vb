@@ -183,12 +183,16 @@ Public Class DelegateCommand : Implements ICommand, IDisposable
         Me.EstaEjecutandose = True
 
         ' The default path invokes the action with no events and no exception capture, so anything
-        ' the action throws propagates to whoever called Execute.
+        ' the action throws propagates to whoever called Execute, once EstaEjecutandose is lowered.
         If Not Me.DispararEventosExecuterStartCompleted Then
             'Para no estarmos añadiendo overhead a la ejecución del comando
             '
             'sin necesidad, solo ejecutará la acción si esta
-            Me.campoExecuteAction.Invoke(parameter)
+            Try
+                Me.campoExecuteAction.Invoke(parameter)
+            Finally
+                Me.EstaEjecutandose = False
+            End Try
         Else
             'Creamos la variable que nos va a recoger la excepción si hubiera
             Dim unException As Exception = Nothing

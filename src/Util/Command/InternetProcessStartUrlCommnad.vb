@@ -172,7 +172,8 @@ Public Class InternetProcessStartUrlCommnad
 
             Catch ex As Exception
                 ' Any failure from Process.Start, such as a scheme with no registered handler, is
-                ' caught and only written to the trace, so this method never throws to its caller.
+                ' caught and written to the trace, which Finally hands to the Trace listeners, so
+                ' this method never throws to its caller.
                 unTextWriter.WriteLine("---")
                 unTextWriter.WriteLine("Proceso [Start] - ERROR")
                 unTextWriter.WriteLine("Proceso [Start] - No se ejecuta por un error")
@@ -182,7 +183,7 @@ Public Class InternetProcessStartUrlCommnad
                 ' The end marker is written on every path, whether the start succeeded, the
                 ' parameter was rejected or an error occurred.
                 unTextWriter.WriteLine("/Eof")
-                unTextWriter.ToString()
+                Trace.WriteLine(unTextWriter.ToString())
             End Try
 
         End Using
