@@ -24,8 +24,7 @@ Public Class GuidCqs : Implements IDisposable
             ' Although this is an instance property, it only delegates to the shared Guid
             ' property, so each read yields a new identifier rendered by the default ToString as
             ' 32 hex digits in five hyphen-separated groups, 36 characters in all.
-            Dim unGuid As Guid = GuidCqs.Guid()
-            Return unGuid.ToString
+            Return GuidCqs.Guid.ToString
         End Get
     End Property
 
@@ -49,8 +48,7 @@ Public Class GuidCqs : Implements IDisposable
         Get
             ' Produces the same 36-character hyphenated text form as GuidToString, but always for
             ' the same empty value.
-            Dim unGuid As Guid = System.Guid.Empty
-            Return unGuid.ToString
+            Return System.Guid.Empty.ToString
         End Get
     End Property
 

@@ -15,8 +15,7 @@ Partial Public Class MainWindow
     ''' the event Handled stops the Click from routing any further.
     ''' </summary>
     Private Sub ButtonGenerar_Click(sender As Object, e As RoutedEventArgs)
-        Dim unGuid As Guid = System.Guid.NewGuid()
-        Me.TextBoxResultado.Text = unGuid.ToString
+        Me.TextBoxResultado.Text = System.Guid.NewGuid().ToString
         AccionPortapapelesCopiar()
         e.Handled = True
     End Sub
