@@ -348,7 +348,6 @@ Public Class DelegateCommand : Implements ICommand, IDisposable
         ' because the disposed flag is already set.
         Me.Dispose(paramQuienMeLLama:=True)
         GC.SuppressFinalize(Me)
-        Exit Sub
     End Sub
 
 #End Region

@@ -38,7 +38,7 @@ Public Class DelegateCommandEjecutadoEventArgs : Inherits EventArgs
     Public ReadOnly Property IsValid As Boolean
         Get
             ' True exactly when no exception was recorded.
-            Return If(Me._ex Is Nothing, True, False)
+            Return Me._ex Is Nothing
         End Get
     End Property
 

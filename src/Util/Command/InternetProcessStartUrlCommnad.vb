@@ -83,7 +83,6 @@ Public Class InternetProcessStartUrlCommnad
         Catch ex As Exception
             '1.- no hay ninguna acción. pero sí decido que NO SEA VÁLIDO
             resultado = False
-            Exit Try
         End Try
 
         Return resultado
@@ -187,8 +186,6 @@ Public Class InternetProcessStartUrlCommnad
             End Try
 
         End Using
-
-        Exit Sub
     End Sub
 
 #Region "Aplicación del Dispose"
